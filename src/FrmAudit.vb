@@ -33,13 +33,17 @@ Public Class FrmAudit
 
     Private taskStartTime As DateTime
     Dim bolDebug As Boolean
+    Dim bolLoaded As Boolean
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' Mono raises Load again each time it recreates the window, so all of this runs once.
+        If bolLoaded Then Exit Sub
+        bolLoaded = True
         bolDebug = False
-        ' CodeBase is a URI. LocalPath turns its directory back into a file system path for the
-        ' task's working directory.
-        CurrentDir = IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly().CodeBase)
-        CurrentDir = New Uri(CurrentDir).LocalPath
+        ' CodeBase is a URI. LocalPath turns it back into a file system path, and its directory is
+        ' the task's working directory.
+        CurrentDir = New Uri(Assembly.GetExecutingAssembly().CodeBase).LocalPath
+        CurrentDir = IO.Path.GetDirectoryName(CurrentDir)
 
         Inicio_ni()
 

@@ -7,6 +7,7 @@ Public Class IpQuery
 End Class
 Public Class IpInfo
     Public Property status() As String
+    Public Property message() As String
     Public Property continent() As String
     Public Property continentCode() As String
     Public Property country() As String
