@@ -525,14 +525,16 @@ Public Class FrmAudit
     Private Sub NotifyIcon1_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles NotifyIcon1.DoubleClick
         Me.Visible = True
         Me.WindowState = FormWindowState.Normal
-        Me.NotifyIcon1.Visible = False
+        ' Mono does not dock a tray icon again once it was hidden, so there the icon stays.
+        Me.NotifyIcon1.Visible = Type.GetType("Mono.Runtime") IsNot Nothing
         Me.ShowInTaskbar = True
     End Sub
 
     Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem1.Click
         Me.Visible = True
         Me.WindowState = FormWindowState.Normal
-        Me.NotifyIcon1.Visible = False
+        ' Mono does not dock a tray icon again once it was hidden, so there the icon stays.
+        Me.NotifyIcon1.Visible = Type.GetType("Mono.Runtime") IsNot Nothing
         Me.ShowInTaskbar = True
     End Sub
 
@@ -544,9 +546,9 @@ Public Class FrmAudit
         ' Minimizing hides the form and leaves only the tray icon.
         If (Me.WindowState = FormWindowState.Minimized) Then
             Me.WindowState = FormWindowState.Minimized
+            Me.ShowInTaskbar = False
             Me.Visible = False
             NotifyIcon1.Visible = True
-            Me.ShowInTaskbar = False
         End If
     End Sub
 
@@ -555,9 +557,9 @@ Public Class FrmAudit
 
         If res = DialogResult.No Then
             Me.WindowState = FormWindowState.Minimized
+            Me.ShowInTaskbar = False
             Me.Visible = False
             NotifyIcon1.Visible = True
-            Me.ShowInTaskbar = False
         End If
         If res = DialogResult.Yes Then
             'Cerrar la Aplicacion
@@ -576,9 +578,11 @@ Public Class FrmAudit
         If DoClose = False Then
             e.Cancel = True
             Me.WindowState = FormWindowState.Minimized
+            ' ShowInTaskbar comes before Visible here, as in FrmMain_SizeChanged and ClosingApp: Mono
+            ' recreates the window when it changes, and shows it again if it was hidden.
+            Me.ShowInTaskbar = False
             Me.Visible = False
             NotifyIcon1.Visible = True
-            Me.ShowInTaskbar = False
         Else
             NotifyIcon1.Icon = Nothing
             NotifyIcon1.Visible = False

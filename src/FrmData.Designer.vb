@@ -33,6 +33,7 @@ Partial Class FrmData
         '
         Me.DgvIp.AllowUserToAddRows = False
         Me.DgvIp.AllowUserToDeleteRows = False
+        Me.DgvIp.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.DgvIp.Location = New System.Drawing.Point(12, 12)
         Me.DgvIp.MultiSelect = False
         Me.DgvIp.Name = "DgvIp"
