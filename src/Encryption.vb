@@ -12,7 +12,7 @@ Public Class Encryption
         objRijndael.Key = key
         objRijndael.Mode = System.Security.Cryptography.CipherMode.ECB
         objEncrypt = objRijndael.CreateEncryptor
-        byteBuff = System.Text.Encoding.ASCII.GetBytes(text)
+        byteBuff = System.Text.Encoding.UTF8.GetBytes(text)
         Return Convert.ToBase64String(objEncrypt.TransformFinalBlock(byteBuff, 0, byteBuff.Length))
     End Function
 
@@ -31,6 +31,6 @@ Public Class Encryption
         objRijndael.Mode = System.Security.Cryptography.CipherMode.ECB
         objDecrypt = objRijndael.CreateDecryptor
         byteBuff = Convert.FromBase64String(text)
-        Return System.Text.Encoding.ASCII.GetString(objDecrypt.TransformFinalBlock(byteBuff, 0, byteBuff.Length))
+        Return System.Text.Encoding.UTF8.GetString(objDecrypt.TransformFinalBlock(byteBuff, 0, byteBuff.Length))
     End Function
 End Class

@@ -7,21 +7,21 @@ Public Class SettingsAndDataTests
         NewWorkDir()
         Using dlg As New FrmCfg
             dlg.Show()
-            dlg.TxbPass.Text = "s3cret-pass"
+            dlg.TxbPass.Text = "contraseña-s3cret"
             dlg.TxbLogins.Text = "7"
             dlg.CboType.SelectedIndex = 0
             dlg.CheckBox1.Checked = True
             dlg.SaveData()
         End Using
         Assert.True(mVars.bolSave)
-        Assert.DoesNotContain("s3cret-pass", File.ReadAllText("Cfg.json"))
+        Assert.DoesNotContain("contraseña-s3cret", File.ReadAllText("Cfg.json"))
         mVars.strMPass = ""
         mVars.intCountFailedLogin = 1
         mVars.intSystem = 1
         mVars.bolRunCmd = False
         Using dlg As New FrmCfg
             dlg.Show()
-            Assert.Equal("s3cret-pass", dlg.TxbPass.Text)
+            Assert.Equal("contraseña-s3cret", dlg.TxbPass.Text)
             Assert.Equal("7", dlg.TxbLogins.Text)
             Assert.Equal(0, dlg.CboType.SelectedIndex)
             Assert.True(dlg.CheckBox1.Checked)
