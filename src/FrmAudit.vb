@@ -352,7 +352,9 @@ Public Class FrmAudit
                 Dim slist As String() = mVars.strMExcludedIPs.Split(";")
 
                 For Each v In slist
-                    If strAddress.StartsWith(v) Then
+                    ' Entries match whole octets: 10.1. covers 10.1.2.3, 10.1.1.1 does not cover
+                    ' 10.1.1.15, and an empty entry covers nothing.
+                    If (strAddress & ".").StartsWith(v.TrimEnd(".") & ".") Then
                         boolExcept = True
                     End If
                 Next
@@ -443,6 +445,8 @@ Public Class FrmAudit
                         Dim exitCode As Integer = pProcess.ExitCode
                         pProcess.Close()
 
+                        ' Only exit code 0 counts as blocked.
+                        pRetorno = (exitCode = 0)
                         LstAdd("Codigo Proceso: " & exitCode)
                         WriteLogFile(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss:ffff") & " - " & strSys & " - " & "Codigo Proceso: " & exitCode)
 
@@ -463,10 +467,10 @@ Public Class FrmAudit
                         pRetorno = False
                     End Try
 
-                    LstAdd("Windows firewall added address=" & strAddress & " to blocked addresses")
-                    WriteLogFile(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss:ffff") & " - " & strSys & " - " & "Sent " & strAddress & " to Windows firewall.")
-
-                    pRetorno = True
+                    If pRetorno Then
+                        LstAdd("Windows firewall added address=" & strAddress & " to blocked addresses")
+                        WriteLogFile(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss:ffff") & " - " & strSys & " - " & "Sent " & strAddress & " to Windows firewall.")
+                    End If
 
                 Catch ex As Exception
                     LstAdd("Add to windows firewall - " & ex.Message)

@@ -35,12 +35,19 @@ Public Class BanTests
     Sub BanThroughTheFirewallRecordsTheRule()
         NewWorkDir()
         UseFirewallStandIn()
-        mVars.strMExcludedIPs = ""
+        ' An excluded address covers neither a longer one nor, after its semicolon, every address.
+        mVars.strMExcludedIPs = "10.1.2.3;"
         Using f = Start()
-            Assert.True(f.AddToBan("10.1.2.3", "MSSQL"))
+            Assert.True(f.AddToBan("10.1.2.30", "MSSQL"))
             Assert.Contains("Codigo Proceso: 0", Shown(f))
+            ' A command that fails is no ban.
+            mVars.strCmdPSBlacklist = "Set-NetFirewallRul -RemoteAddress $ipaddress"
+            Assert.False(f.AddToBan("10.1.2.31", "MSSQL"))
+            Assert.Contains("Codigo Proceso: 1", Shown(f))
+            Assert.DoesNotContain("Windows firewall added address=10.1.2.31 to blocked addresses", Shown(f))
         End Using
-        Assert.Equal({"RemoteAddress=10.1.2.3; DisplayName=Block Remote 10.1.2.3; Direction=inbound; Action=Block"}, File.ReadAllLines("FirewallRules.txt"))
+        Assert.Equal({"RemoteAddress=10.1.2.30; DisplayName=Block Remote 10.1.2.30; Direction=inbound; Action=Block"}, File.ReadAllLines("FirewallRules.txt"))
+        Assert.Equal(0, mVars.dtIp.Select("ip = '10.1.2.31'").Length)
     End Sub
 
     <Fact>
