@@ -82,8 +82,6 @@ Public Class FrmAudit
             mIntProcId = 0
         End Try
 
-        Dim autostart As String = Environment.GetFolderPath(Environment.SpecialFolder.Startup)
-
         If Not bolDebug Then
             ' AndAlso shows the prompt only when no task with this name exists.
             If Not List_task() AndAlso MessageBox.Show("Desea executar " & mProcessName & " al inicio de sesion?", "", MessageBoxButtons.YesNo) = DialogResult.Yes Then
@@ -128,7 +126,7 @@ Public Class FrmAudit
                                 If e.EventRecord.Qualifiers.ToString = "49152" Then
                                     date_created = e.EventRecord.TimeCreated.Value
                                     date_event = date_created.ToString("yyyy/MM/dd HH:mm:ss:ffff")
-                                    event_str = e.EventRecord.FormatDescription.ToString
+                                    event_str = e.EventRecord.FormatDescription
                                     event_type = "MSSQL"
                                     address = event_str.Substring(event_str.IndexOf("[") + 1, event_str.IndexOf("]", event_str.IndexOf("[")) - event_str.IndexOf("[") - 1).Split(":")(1).Trim
 
@@ -149,15 +147,15 @@ Public Class FrmAudit
 
                                     WriteLogFile(String.Format("{0} - {1} - {2}", date_event, event_type, event_str))
                                     mVars.lstAddresses.Add(address)
-                                    LstAdd(String.Format("{0} - {1} : {2} Event: {3}", event_type, address, mVars.lstAddresses.ToArray.Where(Function(x) x = address).Select(Function(x) x).Count, date_event))
+                                    LstAdd(String.Format("{0} - {1} : {2} Event: {3}", event_type, address, mVars.lstAddresses.ToArray.Where(Function(x) x = address).Count, date_event))
 
                                     ' ToArray takes a snapshot, so RemoveAll inside the loop does
                                     ' not change the sequence being enumerated.
-                                    For Each value In mVars.lstAddresses.ToArray.Where(Function(x) Not String.IsNullOrEmpty(x.Trim)).Select(Function(x) x).Distinct.ToArray
+                                    For Each value In mVars.lstAddresses.ToArray.Where(Function(x) Not String.IsNullOrEmpty(x.Trim)).Distinct.ToArray
                                         ' The count includes the entry just added. With
                                         ' intCountFailedLogin = 3, the third stored failure for an
                                         ' address reaches the threshold.
-                                        If mVars.lstAddresses.ToArray.Where(Function(x) x = value).Select(Function(x) x).Count >= mVars.intCountFailedLogin Then
+                                        If mVars.lstAddresses.ToArray.Where(Function(x) x = value).Count >= mVars.intCountFailedLogin Then
                                             If mVars.bolRunCmd Then
                                                 AddToBan(address, event_type)
                                                 ' Removing every stored attempt for the address
@@ -295,7 +293,7 @@ Public Class FrmAudit
         Try
             ' An empty table is never written, so the existing file stays as it was.
             If mVars.dtIp.Rows.Count > 0 Then
-                Dim strCadena As String = JsonConvert.SerializeObject(mVars.dtIp, Formatting.Indented).ToString
+                Dim strCadena As String = JsonConvert.SerializeObject(mVars.dtIp, Formatting.Indented)
                 ' False means no byte order mark is written.
                 Dim utf8 As New UTF8Encoding(False)
                 Using writer As StreamWriter = New StreamWriter("IPList.json", False, utf8)
@@ -311,8 +309,8 @@ Public Class FrmAudit
         'Agrega direcciones bloqueadas al mikrotik
         Dim pRetorno As Boolean
 
-        Dim stdOutput As String = New [String](CType(String.Empty, [Char]()))
-        Dim errOutput As String = New [String](CType(String.Empty, [Char]()))
+        Dim stdOutput As String = String.Empty
+        Dim errOutput As String = String.Empty
 
         LstAdd("Banned IP = " & strAddress)
 
@@ -709,7 +707,7 @@ Public Class FrmAudit
             Dim folder As Microsoft.Win32.TaskScheduler.TaskFolder = ts.GetFolder("\") 'Raiz
 
             For Each t As Microsoft.Win32.TaskScheduler.Task In folder.Tasks
-                If t.Name.ToString = strNombreTarea Then
+                If t.Name = strNombreTarea Then
                     List_task = True
                     Exit Function
                 End If
