@@ -35,7 +35,7 @@ Public Class FrmAudit
     Dim bolDebug As Boolean
     Dim bolLoaded As Boolean
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FrmAudit_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Mono raises Load again each time it recreates the window, so all of this runs once.
         If bolLoaded Then Exit Sub
         bolLoaded = True
@@ -544,7 +544,7 @@ Public Class FrmAudit
         ClosingApp()
     End Sub
 
-    Private Sub FrmMain_SizeChanged(sender As Object, e As EventArgs) Handles MyBase.SizeChanged
+    Private Sub FrmAudit_SizeChanged(sender As Object, e As EventArgs) Handles MyBase.SizeChanged
         ' Minimizing hides the form and leaves only the tray icon.
         If (Me.WindowState = FormWindowState.Minimized) Then
             Me.WindowState = FormWindowState.Minimized
@@ -580,7 +580,7 @@ Public Class FrmAudit
         If DoClose = False Then
             e.Cancel = True
             Me.WindowState = FormWindowState.Minimized
-            ' ShowInTaskbar comes before Visible here, as in FrmMain_SizeChanged and ClosingApp: Mono
+            ' ShowInTaskbar comes before Visible here, as in FrmAudit_SizeChanged and ClosingApp: Mono
             ' recreates the window when it changes, and shows it again if it was hidden.
             Me.ShowInTaskbar = False
             Me.Visible = False
@@ -625,18 +625,18 @@ Public Class FrmAudit
         i = 0
 
         Try
-            For Each strRow In mVars.dtIp.Rows()
-                If strRow(2) = 1 Then
-                    Dim dateEnc As DateTime = strRow(1)
+            For Each row In mVars.dtIp.Rows()
+                If row(2) = 1 Then
+                    Dim dateEnc As DateTime = row(1)
                     ' Bans last intMinTempList minutes from the UTC time stored at ban. For
                     ' example, a ban at 10:00 UTC is lifted on the first tick after 10:01 UTC.
                     ' Both sides must stay in UTC.
                     If DateTime.UtcNow > dateEnc.AddMinutes(intMinTempList) Then
-                        LstAdd("IP: " & strRow(0) & " Removed from temp list.")
-                        WriteLogFile(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss:ffff") & " - IP: " & strRow(0) & " Removed from temp list.")
+                        LstAdd("IP: " & row(0) & " Removed from temp list.")
+                        WriteLogFile(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss:ffff") & " - IP: " & row(0) & " Removed from temp list.")
                         ' Only the status column changes here. The row stays in the table and in
                         ' IPList.json.
-                        strRow(2) = 0
+                        row(2) = 0
                     End If
                 End If
             Next
